@@ -43,6 +43,7 @@ Partial Public Class Form1
 		'Follow events on the currency manager.
 		AddHandler m_bmbEmployees.ItemChanged, _
 			New ItemChangedEventHandler(AddressOf CurrentChanged)
+		AddHandler m_bmbEmployees.ListChanged, Sub() RefreshAppUI()
 		' enable/disable "Clear locaL" button. 
 		btnClear.Enabled = File.Exists(m_schema) And File.Exists(m_diffgram)
 
