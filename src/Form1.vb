@@ -202,6 +202,7 @@ Partial Public Class Form1
 			dvChanges.RowStateFilter = DataViewRowState.ModifiedOriginal _
 			Or DataViewRowState.Deleted Or DataViewRowState.Added
 			gridChanges.DataSource = dvChanges
+			gridChanges.Enabled = m_isReviewingChanges
 		Else
 			btnViewChanges.Text = "Review Changes"
 			m_isReviewingChanges = False
@@ -237,8 +238,11 @@ Partial Public Class Form1
 		' Reject changes on the underlying dataset to discard changes and errors
 		m_dataSet.RejectChanges()
 
-		'clear the changes grid
+		'clear the changes grid and leave the review state
 		gridChanges.DataSource = Nothing
+		m_isReviewingChanges = False
+		btnViewChanges.Text = "Review Changes"
+		gridChanges.Enabled = m_isReviewingChanges
 
 		'Display dataset rows in the grid
 		Dim arrRows As DataRow()
