@@ -11,7 +11,7 @@ Partial Public Class Form1
 	''' <summary>
 	''' The relative path is resolved against the working directory.
 	''' </summary>
-	Private m_connectionString As String = "PROVIDER=Microsoft.Jet.OLEDB.4.0;DATA SOURCE=..\\..\\..\\myemployees.mdb;"
+	Private m_connectionString As String = "PROVIDER=Microsoft.Jet.OLEDB.4.0;DATA SOURCE=..\..\..\myemployees.mdb;"
 	Private m_diffgram As String = "_diffgr_.xml"
 	Private m_schema As String = "_schema_.xml"
 	Private m_conn As OleDbConnection
