@@ -114,8 +114,7 @@ Partial Public Class Form1
 		For val = 0 To arrRows.Length - 1
 			errRow = arrRows(val)
 			' A failed delete, for example, reads "Deleted row. Failed."
-			Dim strError As String = errRow.RowState.ToString() & " row. Failed."
-			errRow.RowError = strError
+			errRow.RowError = errRow.RowState.ToString() & " row. Failed."
 		Next
 	End Sub
 
