@@ -109,10 +109,10 @@ Partial Public Class Form1
 		' errors instead of stopping the update.
 		Dim arrRows As DataRow() = dtEmps.GetErrors()
 		Dim errRow As DataRow
-		Dim val As Integer
+		Dim i As Integer
 
-		For val = 0 To arrRows.Length - 1
-			errRow = arrRows(val)
+		For i = 0 To arrRows.Length - 1
+			errRow = arrRows(i)
 			' A failed delete, for example, reads "Deleted row. Failed."
 			errRow.RowError = errRow.RowState.ToString() & " row. Failed."
 		Next
@@ -249,12 +249,12 @@ Partial Public Class Form1
 		arrRows = dtEmps.GetErrors()
 
 		Dim errRow As DataRow
-		Dim val As Integer
+		Dim i As Integer
 
 		' Any row still flagged after the reject has its errors cleared so the grid stops
 		' marking it.
-		For val = 0 To arrRows.Length - 1
-			errRow = arrRows(val)
+		For i = 0 To arrRows.Length - 1
+			errRow = arrRows(i)
 			errRow.ClearErrors()
 		Next
 
